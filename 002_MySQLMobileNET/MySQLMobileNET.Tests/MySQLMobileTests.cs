@@ -50,11 +50,11 @@ namespace MySQLMobileNET.Tests
         [Fact]
         public void SelectDB()
         {
-            ConnectToTable();
-            mysql.ExecuteQuery("CREATE DATABASE IF NOT EXISTS mobiletest2");
-            mysql.SelectDB("mobiletest2");
+            mysql.Connect(Host, Port, User, Password);
+            mysql.ExecuteQuery("CREATE DATABASE IF NOT EXISTS mobiletest");
+            mysql.SelectDB("mobiletest");
             mysql.ExecuteQuery("SELECT DATABASE()");
-            Assert.Equal("mobiletest2", mysql.GetSingleRecord(0, 0));
+            Assert.Equal("mobiletest", mysql.GetSingleRecord(0, 0));
         }
 
         [Fact]
