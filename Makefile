@@ -18,8 +18,9 @@ database:
 	mariadb -e "CREATE USER IF NOT EXISTS 'testapp'@'localhost' IDENTIFIED BY 'testapp'; \
 		GRANT ALL ON *.* TO 'testapp'@'localhost'"
 
+# -noreset: a server that resets when a client leaves may refuse the window tests' first connection.
 test: build database
-	xvfb-run -a dotnet test MySQLMobile.slnx --no-build -- xUnit.ShadowCopy=false
+	xvfb-run -a -s -noreset dotnet test MySQLMobile.slnx --no-build -- xUnit.ShadowCopy=false
 
 start: build database
 	$(if $(DISPLAY),,xvfb-run -a) mono $(APP)
