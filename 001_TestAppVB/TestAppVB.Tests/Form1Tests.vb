@@ -73,7 +73,11 @@ Public Class Form1Tests
     Public Sub ConnectLogsSuccessOrTheServersText()
         Connect("wrong")
         Assert.Contains("MySQLMobile exception: Access denied for user 'testapp'@'localhost'", Log)
-        Connect()
+        ' A port that is not a number keeps the dialog open, to be put right.
+        Click("ConnectBtn", Sub(dialog)
+                                Answer("OKBtn", "HostEdit", Host, "PortEdit", "abc", "UsernameEdit", User, "PasswordEdit", Password)(dialog)
+                                Answer("OKBtn", "PortEdit", "3306")(dialog)
+                            End Sub)
         Assert.EndsWith("Connect() successful" & vbCrLf, Log)
     End Sub
 

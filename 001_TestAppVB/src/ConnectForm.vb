@@ -15,9 +15,8 @@ Public Class ConnectForm
 
     Private Sub OKBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OKBtn.Click
         m_Host = HostEdit.Text
-		' Throws on empty or non-numeric port text, leaving m_Host already updated and the dialog
-		' open.
-		m_Port = Convert.ToInt32(PortEdit.Text)
+        ' Empty or non-numeric port text keeps the dialog open for the user to put right.
+        If Not Integer.TryParse(PortEdit.Text, m_Port) Then Return
         m_Username = UsernameEdit.Text
         m_Password = PasswordEdit.Text
         Me.DialogResult = DialogResult.OK

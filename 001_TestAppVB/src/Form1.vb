@@ -28,16 +28,17 @@ Public Class Form1
             mysqlMobile.SetEncoding(437)
             mysqlMobile.SetBufferSize(16384)
 
-            Dim form As ConnectForm = New ConnectForm
-            If form.ShowDialog() = DialogResult.OK Then
-                ' In VB a Nothing string also equals "", so a missing host returns here silently,
-                ' with no message logged.
-                If form.m_Host = "" Then
-                    Return
+            Using form As ConnectForm = New ConnectForm
+                If form.ShowDialog() = DialogResult.OK Then
+                    ' In VB a Nothing string also equals "", so a missing host returns here silently,
+                    ' with no message logged.
+                    If form.m_Host = "" Then
+                        Return
+                    End If
+                    mysqlMobile.Connect(form.m_Host, form.m_Port, form.m_Username, form.m_Password)
+                    fnAddMessage("Connect() successful")
                 End If
-                mysqlMobile.Connect(form.m_Host, form.m_Port, form.m_Username, form.m_Password)
-                fnAddMessage("Connect() successful")
-            End If
+            End Using
 
         Catch ex1 As MySQLMobileNET.MySQLMobileException
             fnAddMessage("MySQLMobile exception: " + ex1.Message)
@@ -56,16 +57,17 @@ Public Class Form1
     End Sub
 
     Private Sub SelectDBBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectDBBtn.Click
-        Dim form As StringForm = New StringForm
-        form.SetTitle("Enter database name:")
-        If form.ShowDialog() = DialogResult.OK Then
-            Try
-                mysqlMobile.SelectDB(form.m_String)
-                fnAddMessage("SelectDB() successful")
-            Catch ex As MySQLMobileNET.MySQLMobileException
-                fnAddMessage(ex.Message)
-            End Try
-        End If
+        Using form As StringForm = New StringForm
+            form.SetTitle("Enter database name:")
+            If form.ShowDialog() = DialogResult.OK Then
+                Try
+                    mysqlMobile.SelectDB(form.m_String)
+                    fnAddMessage("SelectDB() successful")
+                Catch ex As MySQLMobileNET.MySQLMobileException
+                    fnAddMessage(ex.Message)
+                End Try
+            End If
+        End Using
     End Sub
 
     Private Sub ExecBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExecBtn.Click

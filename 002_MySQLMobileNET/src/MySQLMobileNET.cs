@@ -102,8 +102,8 @@ namespace MySQLMobileNET
                 throw new MySQLMobileException("host should be non-null and non-empty.");
 
             // The accepted range is inclusive at both ends, matching the message text.
-            if (port < 0 || port > 65536)
-                throw new MySQLMobileException("port should be between 0 and 65536.");
+            if (port < 0 || port > 65535)
+                throw new MySQLMobileException("port should be between 0 and 65535.");
 
             if (username == null)
                 throw new MySQLMobileException("username should be non-null.");
