@@ -21,7 +21,7 @@ Public Class Form1
         TextBox1.Text = TextBox1.Text + str + crlf
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectBtn.Click
+    Private Sub ConnectBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectBtn.Click
         Try
             ' These run on every Connect click, before the dialog opens, so they apply even when
             ' the dialog is cancelled.
