@@ -17,8 +17,7 @@ Public Class Form1
     End Sub
 
     Private Sub fnAddMessage(ByVal str As String)
-        Dim crlf As String = vbCrLf
-        TextBox1.Text = TextBox1.Text + str + crlf
+        TextBox1.Text = TextBox1.Text + str + vbCrLf
     End Sub
 
     Private Sub ConnectBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectBtn.Click

@@ -234,9 +234,7 @@ namespace MySQLMobileNET
                 // msgBytes is reused across calls on this instance, so the returned string
                 // reflects only the bytes up to the first zero after this call.
                 DllWrapper.mysql_get_last_servermessage(this.msgBytes);
-                string message = ByteArrayToStr(this.msgBytes);
-
-                return message;
+                return ByteArrayToStr(this.msgBytes);
             }
             catch (Exception ex)
             {
@@ -462,9 +460,7 @@ namespace MySQLMobileNET
                 // The decoded text runs only up to the first zero byte present after the native
                 // call.
                 DllWrapper.mysql_get_last_error(errorCode, this.errorBytes);
-                string message = ByteArrayToStr(this.errorBytes);
-
-                return message;
+                return ByteArrayToStr(this.errorBytes);
             }
             catch
             {
