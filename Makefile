@@ -1,8 +1,8 @@
 # Install, build and test, and start the program on Debian under Mono: see README.md.
 PACKAGES = mono-complete xvfb xauth mariadb-server libmariadb-dev pkg-config fonts-liberation
 STUB = stubs/MySQLMobile/libMySQLMobile.so
-APP = 001_TestAppVB/src/bin/Debug/net48/TestAppVB.exe
-export FONTCONFIG_FILE = $(CURDIR)/001_TestAppVB/fonts.conf
+APP = TestAppVB/src/bin/Debug/net48/TestAppVB.exe
+export FONTCONFIG_FILE = $(CURDIR)/TestAppVB/fonts.conf
 
 install:
 	apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y $(PACKAGES)
